@@ -56,9 +56,9 @@ Public Class UTF8Tests
     ''' </summary>
     Private Function StartScanner() As String
         Dim script As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/scanner.sh")
-        Dim info As New ProcessStartInfo("bash", """" & script & """ " & Path.Combine(Path.GetTempPath(), "scanner-" & Guid.NewGuid().ToString("N"))) With {
+        Dim startInfo As New ProcessStartInfo("bash", """" & script & """ " & Path.Combine(Path.GetTempPath(), "scanner-" & Guid.NewGuid().ToString("N"))) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
-        scanner = Process.Start(info)
+        scanner = Process.Start(startInfo)
         Return scanner.StandardOutput.ReadLine()
     End Function
 
@@ -100,14 +100,15 @@ Public Class UTF8Tests
     ''' so that no test waits on one.
     ''' </summary>
     Private Sub CloseDialogs()
-        AddHandler dialogCloser.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f.Modal Then
-                                           shownDialogs.Add(f.Text)
-                                           f.Close()
-                                       End If
-                                   Next
-                               End Sub
+        AddHandler dialogCloser.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If f.Modal Then
+                        shownDialogs.Add(f.Text)
+                        f.Close()
+                    End If
+                Next
+            End Sub
         dialogCloser.Start()
     End Sub
 
@@ -175,7 +176,7 @@ Public Class UTF8Tests
     End Sub
 
     <Fact>
-    Public Sub BlankPortNameShowsTheErrorAndSavesNothing()
+    Public Sub BlankPortNameShowsTheOpenErrorAndTheBlankNameErrorAndSavesNothing()
         Dim form As UTF8 = Start()
         form.chkUTF8.Checked = False
         CloseDialogs()
@@ -183,20 +184,9 @@ Public Class UTF8Tests
         form.cboThietBi.Text = "   "
         form.Button1.PerformClick()
 
-        Assert.Contains("Lỗi", shownDialogs)
+        Assert.Equal({"THÔNG BÁO", "Lỗi"}, shownDialogs)
         Assert.Equal("", SettingManager.ReadSetting("ComPortName"))
         Assert.Equal("True", SettingManager.ReadSetting("UTF8Encoding"))
-    End Sub
-
-    <Fact>
-    Public Sub PortThatCannotOpenShowsTheError()
-        Dim form As UTF8 = Start()
-        CloseDialogs()
-
-        form.cboThietBi.Text = "/nonexistent/port"
-        form.Button1.PerformClick()
-
-        Assert.Contains("THÔNG BÁO", shownDialogs)
     End Sub
 
     <Fact>
