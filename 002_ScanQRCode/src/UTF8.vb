@@ -29,6 +29,10 @@ Public Class UTF8
             MonitorSP.Add(SerialPort1)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "THÔNG BÁO")
+            ' CloseSP has closed any earlier port, so the form is no longer connected.
+            LblTb.Text = "Chưa kết nối thiế bị"
+            isConnect = False
+            Exit Sub
         End Try
         LblTb.Text = "Kết nối thành cổng " & (cboThietBi.Text)
         isConnect = True

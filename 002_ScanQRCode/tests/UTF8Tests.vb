@@ -176,17 +176,19 @@ Public Class UTF8Tests
     End Sub
 
     <Fact>
-    Public Sub BlankPortNameShowsTheOpenErrorAndTheBlankNameErrorAndSavesNothing()
-        Dim form As UTF8 = Start()
-        form.chkUTF8.Checked = False
+    Public Sub APortThatCannotOpenShowsTheErrorAndLeavesTheFormUnconnectedAndTheSettingsAsTheyWere()
+        Dim form As UTF8 = Connect(StartScanner())
+        Dim saved As String = SettingManager.ReadSetting("ComPortName")
+        form.cmdOpen.PerformClick()
         CloseDialogs()
 
-        form.cboThietBi.Text = "   "
+        form.cboThietBi.Text = Path.Combine(Path.GetTempPath(), "no-such-port")
         form.Button1.PerformClick()
 
-        Assert.Equal({"THÔNG BÁO", "Lỗi"}, shownDialogs)
-        Assert.Equal("", SettingManager.ReadSetting("ComPortName"))
-        Assert.Equal("True", SettingManager.ReadSetting("UTF8Encoding"))
+        Assert.Equal({"THÔNG BÁO"}, shownDialogs)
+        Assert.Equal("Chưa kết nối thiế bị", form.LblTb.Text)
+        Assert.True(form.Visible)
+        Assert.Equal(saved, SettingManager.ReadSetting("ComPortName"))
     End Sub
 
     <Fact>
