@@ -251,8 +251,8 @@ Public Class UTF8
     End Sub
 
     Private Sub UTF8_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        ' Once connected, any resize, including minimizing, sends the form back to the tray.
-        If isConnect Then
+        ' Once connected, minimizing sends the form back to the tray.
+        If isConnect AndAlso WindowState = FormWindowState.Minimized Then
             HideProgram()
         End If
     End Sub

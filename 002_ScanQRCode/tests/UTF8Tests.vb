@@ -192,12 +192,14 @@ Public Class UTF8Tests
     End Sub
 
     <Fact>
-    Public Sub TrayShowsTheWindowAndAResizeWhileConnectedSendsItBack()
-        Dim form As UTF8 = Connect(StartScanner())
+    Public Sub TrayShowsTheWindowAfterTheConnectAtStartAndMinimizingSendsItBack()
+        Connect(StartScanner()).Close()
+        Dim form As UTF8 = Start()
         Assert.True(WaitFor(Function() Not form.Visible))
 
         form.cmdOpen.PerformClick()
-        Assert.True(WaitFor(Function() form.Visible))
+        ' Restoring the window is a resize too; it stays shown.
+        Assert.False(WaitFor(Function() Not form.Visible, 1))
 
         form.WindowState = FormWindowState.Minimized
         Assert.True(WaitFor(Function() Not form.Visible))
