@@ -66,8 +66,8 @@ Public Class UTF8
             ' Enter is sent after the text unless exactly 64 bytes were waiting when the buffer
             ' was sized.
             Dim flagEnter As Boolean = (val.Length = 64)
-            If SerialPort1.BytesToRead = 0 Then Exit Sub
-            SerialPort1.Read(val, 0, SerialPort1.BytesToRead)
+            If val.Length = 0 Then Exit Sub
+            SerialPort1.Read(val, 0, val.Length)
             If chkUTF8.Checked Then
                 enc = Encoding.UTF8
             End If
