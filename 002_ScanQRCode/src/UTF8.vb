@@ -75,6 +75,7 @@ Public Class UTF8
             If Not flagEnter Then SendKeys.SendWait("{ENTER}")
             If sep = "" Then Exit Sub
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "THÔNG BÁO LỖI")
         End Try
 
     End Sub
