@@ -203,7 +203,8 @@ Public Class UTF8
         End Try
     End Sub
 
-    Private Sub UTF8_MinimumSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MinimumSizeChanged
+    Private Sub UTF8_MinimumSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        If WindowState <> FormWindowState.Minimized Then Exit Sub
         DALRELOR.Visible = True
         DALRELOR.Text = "System Information"
         Me.Hide()
