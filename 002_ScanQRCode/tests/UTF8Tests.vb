@@ -30,8 +30,8 @@ Public Class UTF8Tests
             f.Close()
             f.Dispose()
         Next
-        ' A resize during the closing sends the form to the tray again; a tray icon left visible
-        ' hangs Mono's finalizer when the test domain unloads.
+        ' That second load connects again to a saved port and puts the icon back in the tray; a tray
+        ' icon left visible hangs Mono's finalizer when the test domain unloads.
         For Each form As UTF8 In forms.OfType(Of UTF8)()
             form.DALRELOR.Visible = False
         Next
