@@ -38,7 +38,7 @@ Partial Class UTF8
         Me.About = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
         Me.cmdExitToolStrip = New System.Windows.Forms.ToolStripMenuItem()
-        Me.DALRELOR = New System.Windows.Forms.NotifyIcon(Me.components)
+        Me.NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.SerialPort1 = New System.IO.Ports.SerialPort(Me.components)
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.Button3 = New System.Windows.Forms.Button()
@@ -153,13 +153,13 @@ Partial Class UTF8
         Me.cmdExitToolStrip.Size = New System.Drawing.Size(166, 22)
         Me.cmdExitToolStrip.Text = "Exit"
         '
-        'DALRELOR
+        'NotifyIcon1
         '
-        Me.DALRELOR.BalloonTipText = "AUTO SCAN QR CODE"
-        Me.DALRELOR.ContextMenuStrip = Me.ContextMenuStrip1
-        Me.DALRELOR.Icon = CType(resources.GetObject("DALRELOR.Icon"), System.Drawing.Icon)
-        Me.DALRELOR.Text = "KẾT NỐI THIẾT BỊ SCAN QRCODE"
-        Me.DALRELOR.Visible = True
+        Me.NotifyIcon1.BalloonTipText = "AUTO SCAN QR CODE"
+        Me.NotifyIcon1.ContextMenuStrip = Me.ContextMenuStrip1
+        Me.NotifyIcon1.Icon = CType(resources.GetObject("NotifyIcon1.Icon"), System.Drawing.Icon)
+        Me.NotifyIcon1.Text = "KẾT NỐI THIẾT BỊ SCAN QRCODE"
+        Me.NotifyIcon1.Visible = True
         '
         'SerialPort1
         '
@@ -209,7 +209,7 @@ Partial Class UTF8
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents cmdOpen As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmdExitToolStrip As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents DALRELOR As System.Windows.Forms.NotifyIcon
+    Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon
     Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents cmdKetNoi As System.Windows.Forms.ToolStripMenuItem

@@ -195,7 +195,7 @@ Public Class UTF8
         Try
             CloseSP()
             WindowState = FormWindowState.Normal
-            DALRELOR.Visible = False
+            NotifyIcon1.Visible = False
             Me.Show()
             Me.Dispose()
         Catch ex As Exception
@@ -205,8 +205,8 @@ Public Class UTF8
 
     Private Sub UTF8_MinimumSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If WindowState <> FormWindowState.Minimized Then Exit Sub
-        DALRELOR.Visible = True
-        DALRELOR.Text = "System Information"
+        NotifyIcon1.Visible = True
+        NotifyIcon1.Text = "System Information"
         Me.Hide()
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -215,7 +215,7 @@ Public Class UTF8
     End Sub
     Private Sub cmdOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOpen.Click
         WindowState = FormWindowState.Normal
-        DALRELOR.Visible = True
+        NotifyIcon1.Visible = True
         Me.Show()
     End Sub
     Private Sub About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles About.Click, Button3.Click
@@ -235,18 +235,18 @@ Public Class UTF8
     Private Sub cmdKetNoi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKetNoi.Click
         StartListening()
     End Sub
-    Private Sub NotifyIcon1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DALRELOR.MouseDoubleClick
+    Private Sub NotifyIcon1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon1.MouseDoubleClick
         WindowState = FormWindowState.Normal
-        DALRELOR.Visible = False
+        NotifyIcon1.Visible = False
         Me.Show()
     End Sub
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExitToolStrip.Click
-        DALRELOR.Visible = False
+        NotifyIcon1.Visible = False
         Application.Exit()
     End Sub
     Public Sub HideProgram()
-        DALRELOR.Visible = True
-        DALRELOR.ShowBalloonTip(10)
+        NotifyIcon1.Visible = True
+        NotifyIcon1.ShowBalloonTip(10)
         Me.Hide()
         Me.ShowInTaskbar = False
         WindowState = FormWindowState.Minimized

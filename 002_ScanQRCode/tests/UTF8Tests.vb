@@ -33,7 +33,7 @@ Public Class UTF8Tests
         ' That second load connects again to a saved port and puts the icon back in the tray; a tray
         ' icon left visible hangs Mono's finalizer when the test domain unloads.
         For Each form As UTF8 In forms.OfType(Of UTF8)()
-            form.DALRELOR.Visible = False
+            form.NotifyIcon1.Visible = False
         Next
         WaitFor(Function() False, 0.5)
         dialogCloser.Dispose()
