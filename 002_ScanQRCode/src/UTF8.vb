@@ -23,7 +23,7 @@ Public Class UTF8
             SerialPort1 = New SerialPort(cboThietBi.Text.Trim(), 57600, System.IO.Ports.Parity.None, 8, StopBits.One)
             ' A value of 0 turns off replacement of bytes with parity errors.
             SerialPort1.ParityReplace = Convert.ToByte(0)
-            AddHandler SerialPort1.DataReceived, New SerialDataReceivedEventHandler(AddressOf _serialPort_DataReceived)
+            AddHandler SerialPort1.DataReceived, New SerialDataReceivedEventHandler(AddressOf SerialPort1_DataReceived)
             SerialPort1.Open()
             ' Only a port that opened is tracked, so CloseSP closes just those.
             MonitorSP.Add(SerialPort1)
@@ -46,7 +46,7 @@ Public Class UTF8
         Next
         MonitorSP.Clear()
     End Sub
-    Private Sub _serialPort_DataReceived(ByVal sender As Object, ByVal e As SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
+    Private Sub SerialPort1_DataReceived(ByVal sender As Object, ByVal e As SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
         ' DataReceived is raised on a thread-pool thread, so the read and the keystrokes are moved
         ' onto the UI thread, where the controls and SendKeys can be used.
         Me.Invoke(New EventHandler(Sub() DisplayText(sender)))
@@ -86,7 +86,7 @@ Public Class UTF8
             cboThietBi.Items.Add(sp)
         Next
     End Sub
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub UTF8_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The count includes this process, so more than one means another copy is already open.
         Dim ismultiplerunning As Integer = System.Diagnostics.Process.GetProcessesByName(Application.ProductName).Length
         If ismultiplerunning > 1 Then
