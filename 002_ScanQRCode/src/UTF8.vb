@@ -19,7 +19,6 @@ Public Class UTF8
         CloseSP()
         If cboThietBi.Text.Length = 0 Then Exit Sub
         Try
-            SerialPort1 = New SerialPort(cboThietBi.Text)
             SerialPort1 = New SerialPort(cboThietBi.Text.Trim(), 57600, System.IO.Ports.Parity.None, 8, StopBits.One)
             ' A value of 0 turns off replacement of bytes with parity errors.
             SerialPort1.ParityReplace = Convert.ToByte(0)
@@ -52,7 +51,6 @@ Public Class UTF8
         Me.Invoke(New EventHandler(Sub() DisplayText(sender)))
     End Sub
     Private Sub DisplayText(ByVal sender As Object)
-        Dim sep As String = ""
         Dim val() As Byte
         Try
             Dim chars As Globalization.CultureInfo = Globalization.CultureInfo.GetCultureInfo(InputLanguage.CurrentInputLanguage.Culture.Name)
@@ -73,7 +71,6 @@ Public Class UTF8
             End If
             WedgeKeyPress.ConvertWedgeChars(val, enc)
             If Not flagEnter Then SendKeys.SendWait("{ENTER}")
-            If sep = "" Then Exit Sub
         Catch ex As Exception
             MessageBox.Show(ex.Message, "THÔNG BÁO LỖI")
         End Try
@@ -102,14 +99,11 @@ Public Class UTF8
         Try
             Clipboard.Clear()
             Clipboard.SetText(s)
-            Dim p As String = ""
-            p = Clipboard.GetText
             SendKeys.SendWait("^{v}")
             If flg Then
                 SendKeys.SendWait("{ENTER}")
             End If
             Clipboard.Clear()
-            s = ""
         Catch ex As Exception
             MessageBox.Show(ex.Message, "THÔNG BÁO LỖI")
         End Try

@@ -38,10 +38,6 @@ Namespace Global.System.IO.Ports
             container.Add(Me)
         End Sub
 
-        Public Sub New(ByVal portName As String)
-            Me.PortName = portName
-        End Sub
-
         Public Sub New(ByVal portName As String, ByVal baudRate As Integer, ByVal parity As Parity, ByVal dataBits As Integer, ByVal stopBits As StopBits)
             Me.PortName = portName
             Me.BaudRate = baudRate
