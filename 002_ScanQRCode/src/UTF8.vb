@@ -21,7 +21,7 @@ Public Class UTF8
         Try
             SerialPort1 = New SerialPort(cboThietBi.Text.Trim(), 57600, System.IO.Ports.Parity.None, 8, StopBits.One)
             ' A value of 0 turns off replacement of bytes with parity errors.
-            SerialPort1.ParityReplace = Convert.ToByte(0)
+            SerialPort1.ParityReplace = 0
             AddHandler SerialPort1.DataReceived, New SerialDataReceivedEventHandler(AddressOf SerialPort1_DataReceived)
             SerialPort1.Open()
             ' Only a port that opened is tracked, so CloseSP closes just those.
@@ -33,7 +33,7 @@ Public Class UTF8
             isConnect = False
             Exit Sub
         End Try
-        LblTb.Text = "Kết nối thành cổng " & (cboThietBi.Text)
+        LblTb.Text = "Kết nối thành cổng " & cboThietBi.Text
         isConnect = True
         SaveFileConfig()
         HideProgram()
@@ -134,7 +134,7 @@ Public Class UTF8
 
     Public Sub LoadFileConfig()
         Try
-            cboThietBi.Text = Encryption.Decrypt(Encryption.DecodeBase64((CommonUtils.RemoveWhiteSpacesOfText(SettingManager.ReadSetting("ComPortName")))))
+            cboThietBi.Text = Encryption.Decrypt(Encryption.DecodeBase64(CommonUtils.RemoveWhiteSpacesOfText(SettingManager.ReadSetting("ComPortName"))))
         Catch ex As Exception
             ' A value that does not decode is used as plain text, so both encoded and plain port
             ' names load.
@@ -143,14 +143,14 @@ Public Class UTF8
         Try
             ' Setting Checked here raises chkAuto_CheckedChanged, so loading the settings also
             ' rewrites the Run key entry.
-            chkAuto.Checked = Boolean.Parse(Encryption.Decrypt(Encryption.DecodeBase64((CommonUtils.RemoveWhiteSpacesOfText(SettingManager.ReadSetting("AutoWindows"))))))
+            chkAuto.Checked = Boolean.Parse(Encryption.Decrypt(Encryption.DecodeBase64(CommonUtils.RemoveWhiteSpacesOfText(SettingManager.ReadSetting("AutoWindows")))))
         Catch ex As Exception
             ' AutoWindows and UTF8Encoding are saved as plain "True"/"False", so they are normally
             ' read through this fallback.
             chkAuto.Checked = Boolean.Parse(SettingManager.ReadSetting("AutoWindows"))
         End Try
         Try
-            chkUTF8.Checked = Boolean.Parse(Encryption.Decrypt(Encryption.DecodeBase64((CommonUtils.RemoveWhiteSpacesOfText(SettingManager.ReadSetting("UTF8Encoding"))))))
+            chkUTF8.Checked = Boolean.Parse(Encryption.Decrypt(Encryption.DecodeBase64(CommonUtils.RemoveWhiteSpacesOfText(SettingManager.ReadSetting("UTF8Encoding")))))
         Catch ex As Exception
             chkUTF8.Checked = Boolean.Parse(SettingManager.ReadSetting("UTF8Encoding"))
         End Try
