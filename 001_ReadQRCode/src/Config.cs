@@ -207,21 +207,17 @@ namespace ReadQRCode
             }
         }
 
-        /// <summary>
-        /// The local variable shadows the property name inside this getter only; it does not
-        /// recurse.
-        /// </summary>
         public static int Handshake
         {
             get
             {
-                String HandshakeStr = ConfigurationManager.AppSettings[HandshakeCFG];
-                int Handshake = 0;
-                if (!Int32.TryParse(HandshakeStr, out Handshake))
+                String handshakeStr = ConfigurationManager.AppSettings[HandshakeCFG];
+                int handshake = 0;
+                if (!Int32.TryParse(handshakeStr, out handshake))
                 {
                     return 0;
                 }
-                return Handshake;
+                return handshake;
             }
             set
             {
